@@ -327,8 +327,8 @@ Partial Public Class frmOption
             (Trim(txtDir2002.Text).ToLower <> strctMySubject.sDataDir(2) And chk2002.Checked = False) Or _
             (Trim(txtDir2001.Text).ToLower <> strctMySubject.sDataDir(1) And chk2001.Checked = False) Or _
             (Trim(txtDir2000.Text).ToLower <> strctMySubject.sDataDir(0) And chk2000.Checked = False) Then
-            ' Shows tab 1 so the year choices can be seen while the question is open.
-            TabControl1.SelectedIndex = 1
+            ' Shows tab 3 so the year choices can be seen while the question is open.
+            TabControl1.SelectedIndex = 3
             ' Yes sets the search box of every year whose folder changed: ticked if the folder is
             ' filled, unticked if it was cleared. This applies to boxes that were already ticked
             ' as well. No saves the choices as they are. This step runs after the
