@@ -876,6 +876,14 @@ Partial Public Class frmOption
 
     End Sub
 
+    Private Sub lboxSelectFormat_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles lboxSelectFormat.MouseDown
+        Console.WriteLine("lboxSelectFormat.MouseDown")
+        'マウスの左ボタンが押されたので、ドラッグの開始位置を記録する
+        If e.Button = MouseButtons.Left Then
+            mouseDownPoint = New Point(e.X, e.Y)
+        End If
+    End Sub
+
     ''' <summary>
     ''' Clearing here stops a later MouseMove with no button pressed from starting a drag.
     ''' </summary>
