@@ -70,17 +70,18 @@ Partial Public Class frmOption
     'アーカイブ（集合画面内）：コンテクストメニュー---------------------------------------
     Private Sub ContextMenuStripPaperFormat_Opening(sender As System.Object, e As System.ComponentModel.CancelEventArgs) Handles ContextMenuStripPaperFormat.Opening
 
-        ' Stays True, leaving Delete enabled, unless the selected item is the default or a
-        ' built-in template.
+        ' Stays True, leaving Delete enabled, unless no item is selected or the selected item is
+        ' the default or a built-in template.
         Dim bWord As Boolean = True
         Dim sDefTemplate As String
         Dim sTemplate As String
         Dim sSysTemplate As String
 
-        ' With no default set, the built-in check below is skipped as well, and Delete stays
-        ' enabled.
-        If Not IsNothing(strctMySubject.sDefTemplate) Then
-            sTemplate = CType(lboxSelectFormat.SelectedItem, String)
+        ' sDefTemplate is Nothing when no default is set, and then matches no item.
+        sTemplate = CType(lboxSelectFormat.SelectedItem, String)
+        If IsNothing(sTemplate) Then
+            bWord = False
+        Else
             sDefTemplate = strctMySubject.sDefTemplate
             If sDefTemplate = sTemplate Then
                 bWord = False

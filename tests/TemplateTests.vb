@@ -102,10 +102,17 @@ Public Class TemplateTests
     End Sub
 
     <Fact>
-    Public Sub DeleteIsDisabledForTheDefaultAndTheBuiltInTemplates()
+    Public Sub DeleteIsDisabledForNoSelectionTheDefaultAndTheBuiltInTemplates()
         Store("lboxSelectFormat", "B4縦.dot")
         Dim f = Open()
         f.TabControl1.SelectedIndex = 1
+
+        ' Choosing the word processor leaves no item selected.
+        f.rdoIchitaro.PerformClick()
+        f.ContextMenuStripPaperFormat.Show(f.lboxSelectFormat, New Point(5, 5))
+        Assert.False(f.ToolStripMenuItemDelete.Enabled, "no selection")
+        f.ContextMenuStripPaperFormat.Close()
+        f.rdoWord.PerformClick()
 
         For Each sTemplate In {"B4縦.dot", "A4縦.dot"}
             f.lboxSelectFormat.SelectedItem = sTemplate
