@@ -657,9 +657,8 @@ Partial Public Class frmOption
                     '処理の打ち切り
                     Exit Sub
                 End If
-                ' Select Case compares text case-sensitively, so ".DOT" or ".Jtt" goes to Case
-                ' Else and ends the loop.
-                Select Case System.IO.Path.GetExtension(fileName)
+                ' The extension is lowercased, so ".DOT" or ".Jtt" is taken as well.
+                Select Case System.IO.Path.GetExtension(fileName).ToLower
                     Case ".dot", ".dotx"
                         ' A template for the format not selected is skipped silently and the loop
                         ' continues.
@@ -720,8 +719,8 @@ Partial Public Class frmOption
             '複数のファイルがドロップされた時は、すべて調べる
             Dim fileName As String
             ' One bad entry refuses the whole drop: a folder or missing path, an extension outside
-            ' the four listed, or a template for the format not selected. The extension check is
-            ' case-sensitive, as in DragDrop.
+            ' the four listed, or a template for the format not selected. The extension check
+            ' ignores case, as in DragDrop.
             For Each fileName In fileNames
                 '調べる
                 If System.IO.File.Exists(fileName) = False Then
@@ -730,7 +729,7 @@ Partial Public Class frmOption
                     '処理の打ち切り
                     Exit Sub
                 End If
-                Select Case System.IO.Path.GetExtension(fileName)
+                Select Case System.IO.Path.GetExtension(fileName).ToLower
                     Case ".dot", ".dotx"
                         If rdoWord.Checked = False Then
                             e.Effect = DragDropEffects.None
@@ -849,7 +848,7 @@ Partial Public Class frmOption
                 Dim filename = CStr(listBox1.Items(idx))
                 ' The list shows bare file names; the full path is rebuilt from the extension,
                 ' using the same folders the drop handler copies into.
-                Select Case System.IO.Path.GetExtension(filename)
+                Select Case System.IO.Path.GetExtension(filename).ToLower
                     Case ".dot", ".dotx"
                         filename = strctMySubject.sInitTempDir & "\word\" & filename
                     Case ".jtt", ".jttc"

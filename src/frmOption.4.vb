@@ -164,7 +164,7 @@ Partial Public Class frmOption
                 ' A missing file ends the whole handler. Files copied before it stay copied, but
                 ' the list is not rebuilt.
                 If System.IO.File.Exists(sFName) = False Then Exit Sub
-                If ".dot" = System.IO.Path.GetExtension(sFName) OrElse ".dotx" = System.IO.Path.GetExtension(sFName) Then
+                If ".dot" = System.IO.Path.GetExtension(sFName).ToLower OrElse ".dotx" = System.IO.Path.GetExtension(sFName).ToLower Then
                     ' A file of the other program's type is skipped without notice.
                     If rdoWord.Checked Then
                         Try
@@ -175,7 +175,7 @@ Partial Public Class frmOption
                         Catch ex As Exception
                         End Try
                     End If
-                ElseIf ".jtt" = System.IO.Path.GetExtension(sFName) OrElse ".jttc" = System.IO.Path.GetExtension(sFName) Then
+                ElseIf ".jtt" = System.IO.Path.GetExtension(sFName).ToLower OrElse ".jttc" = System.IO.Path.GetExtension(sFName).ToLower Then
                     If rdoIchitaro.Checked Then
                         Try
                             My.Computer.FileSystem.CopyFile(CType(sFName, String), CType(strctMySubject.sInitTempDir & "\ICHITARO\" & System.IO.Path.GetFileName(sFName), String), UIOption.AllDialogs, UICancelOption.DoNothing)
