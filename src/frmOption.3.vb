@@ -785,7 +785,7 @@ Partial Public Class frmOption
         ' whether a previous position is held.
         Dim nowPoint As New Point(e.X, e.Y)
         'ToolTipの表示を変更する
-        If Not mouseTipsPoint.IsEmpty Then
+        If mouseTipsPoint.IsEmpty Then
             'マウスが入って最初のMouseMove
             Dim listBox1 As ListBox = CType(sender, ListBox)
             ' IndexFromPoint returns -1 when the pointer is below the last item; the tooltip then
@@ -798,6 +798,7 @@ Partial Public Class frmOption
                     Console.WriteLine("SetToolTip [" & lboxSelectFormat.Items(idx) & "]")
                 End With
             End If
+            mouseTipsPoint = nowPoint
         Else
             'マウスがコントロールに乗っている時のMouseMove
             Dim listBox1 As ListBox = CType(sender, ListBox)
