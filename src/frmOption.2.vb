@@ -332,7 +332,7 @@ Partial Public Class frmOption
             ' Yes sets the search box of every year whose folder changed: ticked if the folder is
             ' filled, unticked if it was cleared. This applies to boxes that were already ticked
             ' as well. No saves the choices as they are. This step runs after the
-            ' at-least-one-year check, so boxes cleared here are not checked against that rule.
+            ' at-least-one-year check, so that rule is checked again after Yes.
             If MsgBoxResult.Yes = MsgBox("データフォルダと検索対象年度の設定の同期をとりますか？", MsgBoxStyle.Question Or MsgBoxStyle.YesNo, "確認") Then
                 If Trim(txtDir2016.Text).ToLower <> strctMySubject.sDataDir(16) Then
                     chk2016.Checked = Not (Trim(txtDir2016.Text) = "")
@@ -384,6 +384,11 @@ Partial Public Class frmOption
                 End If
                 If Trim(txtDir2000.Text).ToLower <> strctMySubject.sDataDir(0) Then
                     chk2000.Checked = Not (Trim(txtDir2000.Text) = "")
+                End If
+                If Not (chk2016.Checked Or chk2015.Checked Or chk2014.Checked Or chk2013.Checked Or chk2012.Checked Or chk2011.Checked Or chk2010.Checked Or chk2009.Checked Or chk2008.Checked Or chk2007.Checked Or chk2006.Checked Or chk2005.Checked Or chk2004.Checked Or chk2003.Checked Or chk2002.Checked Or chk2001.Checked Or chk2000.Checked) Then
+                    MsgBox("検索対象とする年度が選択されていません。" & vbCrLf & _
+                           "いずれかの年度にチェックを入れてください。", MsgBoxStyle.Exclamation, "エラー")
+                    Exit Sub
                 End If
             End If
         End If
