@@ -28,6 +28,7 @@ Partial Public Class frmOption
     ''' </summary>
     Private Sub btnOK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnOK.Click
         Dim sWork As String
+        Dim myProxy As System.Net.WebProxy = Nothing
 
         With strctMySubject
             ' Folder and proxy checks run only for the "admin" level. Other levels skip straight
@@ -250,11 +251,9 @@ Partial Public Class frmOption
                     Else
                         Try
                             Dim myProxyUrl As New Uri("http://" & Trim(txtProxyURL.Text) & ":" & nudProxyPort.Value.ToString)
-                            Dim myProxy As New System.Net.WebProxy(myProxyUrl)
-                            ' This sets the proxy for the whole process at once, before the year
-                            ' checks below. It stays in effect even if a later check stops the
-                            ' save.
-                            System.Net.GlobalProxySelection.Select = myProxy
+                            ' The proxy is set for the whole process only once the settings are
+                            ' saved below, so a later check that stops the save leaves it as it was.
+                            myProxy = New System.Net.WebProxy(myProxyUrl)
                         Catch ex As Exception
                             MsgBox("プロキシサーバーが正しく指定されていません。", MsgBoxStyle.Exclamation, "エラー")
                             txtProxyURL.Focus()
@@ -402,6 +401,7 @@ Partial Public Class frmOption
         ' If the write did not succeed, bFinished stays unset and the form stays open, so the user
         ' can try again or cancel.
         If pb_bConfigWriteSuccess = True Then
+            If Not IsNothing(myProxy) Then System.Net.GlobalProxySelection.Select = myProxy
             bFinished = True
             Me.Close()
         Else
