@@ -72,7 +72,7 @@ Partial Public Class frmOption
 
         ' Stays True, leaving Delete enabled, unless no item is selected or the selected item is
         ' the default or a built-in template.
-        Dim bWord As Boolean = True
+        Dim bCanDelete As Boolean = True
         Dim sDefTemplate As String
         Dim sTemplate As String
         Dim sSysTemplate As String
@@ -80,23 +80,23 @@ Partial Public Class frmOption
         ' sDefTemplate is Nothing when no default is set, and then matches no item.
         sTemplate = CType(lboxSelectFormat.SelectedItem, String)
         If IsNothing(sTemplate) Then
-            bWord = False
+            bCanDelete = False
         Else
             sDefTemplate = strctMySubject.sDefTemplate
             If sDefTemplate = sTemplate Then
-                bWord = False
+                bCanDelete = False
             Else
                 For Each sSysTemplate In pv_csSystemTemplate
                     If rdoWord.Checked Then
                         ' Built-in names are held without extension and compared ignoring case, so
                         ' "Letter" matches "letter.DOT". Only .dot is checked here, not .dotx.
                         If (sSysTemplate & ".dot").ToLower = sTemplate.ToLower Then
-                            bWord = False
+                            bCanDelete = False
                             Exit For
                         End If
                     Else
                         If (sSysTemplate & ".jtt").ToLower = sTemplate.ToLower Then
-                            bWord = False
+                            bCanDelete = False
                             Exit For
                         End If
                     End If
@@ -106,7 +106,7 @@ Partial Public Class frmOption
 
         ' The item is looked up by its Name, so renaming the menu item in the designer breaks this
         ' line.
-        ContextMenuStripPaperFormat.Items("ToolStripMenuItemDelete").Enabled = bWord
+        ContextMenuStripPaperFormat.Items("ToolStripMenuItemDelete").Enabled = bCanDelete
     End Sub
 
     'オブションタブ：テンプレート追加 Click-----------------------------------------------
