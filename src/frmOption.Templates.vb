@@ -22,7 +22,7 @@ Partial Public Class frmOption
                     ' Sends the file to the recycle bin. With DoNothing, cancelling the shell
                     ' dialog raises no error, so the list below is still rebuilt. Any other
                     ' failure skips the rebuild and is swallowed.
-                    My.Computer.FileSystem.DeleteFile(CType(strctMySubject.sInitTempDir & "\word\" & sTemplate, String), UIOption.AllDialogs, RecycleOption.SendToRecycleBin, UICancelOption.DoNothing)
+                    My.Computer.FileSystem.DeleteFile(strctMySubject.sInitTempDir & "\word\" & sTemplate, UIOption.AllDialogs, RecycleOption.SendToRecycleBin, UICancelOption.DoNothing)
 
                     '用紙名称のListBox作成
                     Call SetPaperSizeList(Me.lboxSelectFormat, "Word")
@@ -45,7 +45,7 @@ Partial Public Class frmOption
             Else
                 Try
                     ' Same steps as the Word branch, but for the ICHITARO folder.
-                    My.Computer.FileSystem.DeleteFile(CType(strctMySubject.sInitTempDir & "\ICHITARO\" & sTemplate, String), UIOption.AllDialogs, RecycleOption.SendToRecycleBin, UICancelOption.DoNothing)
+                    My.Computer.FileSystem.DeleteFile(strctMySubject.sInitTempDir & "\ICHITARO\" & sTemplate, UIOption.AllDialogs, RecycleOption.SendToRecycleBin, UICancelOption.DoNothing)
 
                     '用紙名称のListBox作成
                     Call SetPaperSizeList(Me.lboxSelectFormat, "Ichitaro")
@@ -171,14 +171,14 @@ Partial Public Class frmOption
                             ' Only the file name is kept. A template with the same name is
                             ' overwritten after the shell prompt, and cancelling that prompt skips
                             ' the file without an error.
-                            My.Computer.FileSystem.CopyFile(CType(sFName, String), CType(strctMySubject.sInitTempDir & "\word\" & System.IO.Path.GetFileName(sFName), String), UIOption.AllDialogs, UICancelOption.DoNothing)
+                            My.Computer.FileSystem.CopyFile(sFName, strctMySubject.sInitTempDir & "\word\" & System.IO.Path.GetFileName(sFName), UIOption.AllDialogs, UICancelOption.DoNothing)
                         Catch ex As Exception
                         End Try
                     End If
                 ElseIf ".jtt" = System.IO.Path.GetExtension(sFName).ToLower OrElse ".jttc" = System.IO.Path.GetExtension(sFName).ToLower Then
                     If rdoIchitaro.Checked Then
                         Try
-                            My.Computer.FileSystem.CopyFile(CType(sFName, String), CType(strctMySubject.sInitTempDir & "\ICHITARO\" & System.IO.Path.GetFileName(sFName), String), UIOption.AllDialogs, UICancelOption.DoNothing)
+                            My.Computer.FileSystem.CopyFile(sFName, strctMySubject.sInitTempDir & "\ICHITARO\" & System.IO.Path.GetFileName(sFName), UIOption.AllDialogs, UICancelOption.DoNothing)
                         Catch ex As Exception
                         End Try
                     End If
