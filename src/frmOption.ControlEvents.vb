@@ -843,8 +843,6 @@ Partial Public Class frmOption
                     'アイテム上でない時は終了
                     Exit Sub
                 End If
-                'DragDropEffectsを決定
-                Dim dde As DragDropEffects
                 'ドラッグされるデータからファイル名を作成する
                 Dim filename = CStr(listBox1.Items(idx))
                 ' The list shows bare file names; the full path is rebuilt from the extension,
@@ -866,7 +864,7 @@ Partial Public Class frmOption
                 Dim data As DataObject = New DataObject(DataFormats.FileDrop, fns)
                 ' DoDragDrop does not return until the drop completes or is cancelled, so the
                 ' reset below runs after the drag ends.
-                dde = listBox1.DoDragDrop(data, DragDropEffects.Copy)
+                listBox1.DoDragDrop(data, DragDropEffects.Copy)
 
                 'ドラッグが終了もしくはキャンセルされたので
                 'ドラッグの開始位置をクリアする

@@ -73,7 +73,6 @@ Partial Public Class frmOption
         ' Stays True, leaving Delete enabled, unless no item is selected or the selected item is
         ' the default or a built-in template.
         Dim bCanDelete As Boolean = True
-        Dim sDefTemplate As String
         Dim sTemplate As String
         Dim sSysTemplate As String
 
@@ -82,8 +81,7 @@ Partial Public Class frmOption
         If IsNothing(sTemplate) Then
             bCanDelete = False
         Else
-            sDefTemplate = strctMySubject.sDefTemplate
-            If sDefTemplate = sTemplate Then
+            If strctMySubject.sDefTemplate = sTemplate Then
                 bCanDelete = False
             Else
                 For Each sSysTemplate In pv_csSystemTemplate
