@@ -41,7 +41,7 @@ Partial Public Class frmOption
         strctObject.txtDir2002 = Me.txtDir2002
         strctObject.txtDir2001 = Me.txtDir2001
         strctObject.txtDir2000 = Me.txtDir2000
-        ' Update check boxes exist only for 2004 to 2015, while folders and year boxes cover 2000
+        ' Only the update boxes for 2004 to 2015 are stored, while folders and year boxes cover 2000
         ' to 2016.
         strctObject.chkUpdate2015 = Me.chkUpdate2015
         strctObject.chkUpdate2014 = Me.chkUpdate2014
@@ -120,7 +120,7 @@ Partial Public Class frmOption
     '
     '   返り値      :  なし
     '
-    '   機能定義    :   Private Sub btnDirEdit2009_Click()
+    '   機能定義    :   Private Sub btnDirEdit2016_Click()
     '
     '   備考        :  Handles btnDirEdit2000.Click、btnDirEdit2001.Click
     '               :  Handles btnDirEdit2002.Click、btnDirEdit2003.Click
@@ -410,7 +410,7 @@ Partial Public Class frmOption
     '
     '   返り値      :  なし
     '
-    '   機能定義    :   Private Sub CheckBoxx_CheckedChanged(
+    '   機能定義    :   Private Sub chk2016_CheckedChanged(
     '
     '   備考        :   Handles chk2000.CheckedChanged、chk2001.CheckedChanged
     '               :   Handles chk2002.CheckedChanged、chk2003.CheckedChanged

@@ -306,9 +306,8 @@ Partial Public Class frmOption
         End If
 
         ' sDataDir is indexed by year minus 2000, so 2016 is 16 and 2000 is 0. The box text is
-        ' lowercased but the stored entry is not, so they match only if the stored entry is
-        ' lowercase too. The prompt appears when any year has a changed folder and an unticked
-        ' search box.
+        ' lowercased, as Set_SubjectCode lowercases the stored entry. The prompt appears when any
+        ' year has a changed folder and an unticked search box.
         If (Trim(txtDir2016.Text).ToLower <> strctMySubject.sDataDir(16) And chk2016.Checked = False) Or _
             (Trim(txtDir2015.Text).ToLower <> strctMySubject.sDataDir(15) And chk2015.Checked = False) Or _
             (Trim(txtDir2014.Text).ToLower <> strctMySubject.sDataDir(14) And chk2014.Checked = False) Or _
